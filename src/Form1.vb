@@ -339,6 +339,7 @@ Public Class Form1
 
                 i = getGridIndex(selectedEmployee)
                 If i > -1 Then
+                    grid.ClearSelection()
                     grid.Rows(i).Selected = True
                 End If
             End If
@@ -364,6 +365,7 @@ Public Class Form1
 
                 i = getGridIndex(selectedEmployee)
                 If i > -1 Then
+                    grid.ClearSelection()
                     grid.Rows(i).Selected = True
                 End If
             End If
@@ -389,6 +391,7 @@ Public Class Form1
 
         index = getGridIndex(e.Node.Text)
         If index > -1 Then
+            grid.ClearSelection()
             grid.Rows(index).Selected = True
         End If
     End Sub
