@@ -187,15 +187,15 @@ Public Class Form1
                 carla})
 
 
-            Dim smaillImageList As ImageList = New ImageList()
+            Dim smallImageList As ImageList = New ImageList()
             Dim largeImageList As ImageList = New ImageList()
 
-            smaillImageList.Images.Add(Image.FromFile("../../ceo.jpg"))
-            smaillImageList.Images.Add(Image.FromFile("../../manager.jpg"))
-            smaillImageList.Images.Add(Image.FromFile("../../engineer.jpg"))
-            smaillImageList.Images.Add(Image.FromFile("../../secretary.jpg"))
-            smaillImageList.Images.Add(Image.FromFile("../../male.jpg"))
-            smaillImageList.Images.Add(Image.FromFile("../../female.jpg"))
+            smallImageList.Images.Add(Image.FromFile("../../ceo.jpg"))
+            smallImageList.Images.Add(Image.FromFile("../../manager.jpg"))
+            smallImageList.Images.Add(Image.FromFile("../../engineer.jpg"))
+            smallImageList.Images.Add(Image.FromFile("../../secretary.jpg"))
+            smallImageList.Images.Add(Image.FromFile("../../male.jpg"))
+            smallImageList.Images.Add(Image.FromFile("../../female.jpg"))
 
             largeImageList.Images.Add(Image.FromFile("../../ceo.jpg"))
             largeImageList.Images.Add(Image.FromFile("../../manager.jpg"))
@@ -205,7 +205,7 @@ Public Class Form1
             largeImageList.Images.Add(Image.FromFile("../../female.jpg"))
 
             listView1.LargeImageList = largeImageList
-            listView1.SmallImageList = smaillImageList
+            listView1.SmallImageList = smallImageList
 
             AddHandler listView1.SelectedIndexChanged, New EventHandler(AddressOf listView1_SelectedIndexChanged)
 
@@ -239,16 +239,16 @@ Public Class Form1
                 ben, carla})
 
 
-            Dim smaillImageList As ImageList = New ImageList()
+            Dim smallImageList As ImageList = New ImageList()
             Dim largeImageList As ImageList = New ImageList()
 
-            smaillImageList.Images.Add(Image.FromFile("../../man.png"))
-            smaillImageList.Images.Add(Image.FromFile("../../woman.png"))
+            smallImageList.Images.Add(Image.FromFile("../../man.png"))
+            smallImageList.Images.Add(Image.FromFile("../../woman.png"))
 
             largeImageList.Images.Add(Image.FromFile("../../man.png"))
             largeImageList.Images.Add(Image.FromFile("../../woman.png"))
             listView2.LargeImageList = largeImageList
-            listView2.SmallImageList = smaillImageList
+            listView2.SmallImageList = smallImageList
 
             AddHandler listView2.SelectedIndexChanged, New EventHandler(AddressOf listView2_SelectedIndexChanged)
 
