@@ -95,9 +95,9 @@ Public Class Form1
         If contentType = "Hierarchy" Then
             ' Image index 0 is the man picture and 1 is the woman picture; each node's image
             ' arguments select from this list.
-            Dim manMaleImage As New ImageList()
-            manMaleImage.Images.Add(Image.FromFile("../../man.jpg"))
-            manMaleImage.Images.Add(Image.FromFile("../../woman.jpg"))
+            Dim manWomanImageList As New ImageList()
+            manWomanImageList.Images.Add(Image.FromFile("../../man.jpg"))
+            manWomanImageList.Images.Add(Image.FromFile("../../woman.jpg"))
 
             nodes = New List(Of TreeNode)()
 
@@ -108,7 +108,7 @@ Public Class Form1
             ' Redrawing is suspended until EndUpdate so the tree is not repainted after each Add.
             treeView1.BeginUpdate()
             treeView1.BackColor = Color.FromArgb(224, 224, 255)
-            treeView1.ImageList = manMaleImage
+            treeView1.ImageList = manWomanImageList
 
             treeView1.Nodes.Add("Michael Levinski", "Michael Levinski", 0, 0)
             treeView1.Nodes(0).ImageIndex = 0
