@@ -141,11 +141,11 @@ Public Class Form1
         ' Structure List
         If contentType = "Structure" Then
             listView1 = New ListView()
-            listView1.HideSelection() = False
+            listView1.HideSelection = False
             ' With single selection, selecting an item from another panel replaces the previous
             ' selection instead of adding to it.
-            listView1.MultiSelect() = False
-            listView1.View() = View.List
+            listView1.MultiSelect = False
+            listView1.View = View.List
 
             ' The second argument indexes the image lists filled below: 0 ceo, 1 manager, 2
             ' engineer, 3 secretary, 4 male, 5 female. Reordering those Adds changes every icon.
@@ -215,9 +215,9 @@ Public Class Form1
         ' List of employees
         If contentType = "List" Then
             listView2 = New ListView()
-            listView2.HideSelection() = False
-            listView2.MultiSelect() = False
-            listView2.View() = View.List
+            listView2.HideSelection = False
+            listView2.MultiSelect = False
+            listView2.View = View.List
 
             Dim ben As ListViewItem = New ListViewItem("Ben Lewis", 0)
             Dim carla As ListViewItem = New ListViewItem("Carla Roberts", 1)
